@@ -207,7 +207,7 @@ Public Class mFrmMT2116
             With .CntHP
                 .mcntHP_Init()
                 .mcntHP_NAME(0) = gHeaderTitle
-                .mcntHP_NAME(1) = gstrName
+                .mcntHP_NAME(1) = gstrIni名称
                 .mcntHP_NAME(2) = gstrVER
                 .mcntHP_NAME(3) = "店舗番号:"
                 .mcntHP_NAME(4) = Format(gintIni店舗, "####0")
