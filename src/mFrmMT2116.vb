@@ -311,6 +311,7 @@ Public Class mFrmMT2116
             ' The range form is the real user interface. When it closes, this host form closes too
             ' and the session ends.
             .ShowDialog()
+            Me.Enabled = True  ' Mono ignores Close on a disabled form.
             Me.Close()
         End With
     End Sub

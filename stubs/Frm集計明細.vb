@@ -56,18 +56,14 @@ Namespace Frm集計明細
 
         ''' <summary>Runs the query; with gblnFrmDisp the progress window shows meanwhile.</summary>
         Public Shadows Function ShowDialog() As DialogResult
-            If gblnFrmDisp Then Return MyBase.ShowDialog()
+            If gblnFrmDisp Then
+                Me.Show()
+                Me.Refresh()
+            End If
             sub集計()
+            Me.Hide()
             Return DialogResult.OK
         End Function
-
-        Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown(e)
-            Me.Refresh()
-            sub集計()
-            Me.DialogResult = DialogResult.OK
-            Me.Close()
-        End Sub
 
         Private Sub sub集計()
             Dim objCmd As New Npgsql.NpgsqlCommand With {.Connection = gcnnMate}
