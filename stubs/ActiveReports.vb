@@ -61,9 +61,8 @@ Namespace DataDynamics.ActiveReports
     End Class
     Public Class GroupFooter : Inherits Section : End Class
     Public Class Detail : Inherits Section
-        Friend mlstBookmark As New List(Of String)
+        ''' <summary>The viewer shows no bookmark tree, so bookmarks are not kept.</summary>
         Public Sub AddBookmark(ByVal strText As String)
-            mlstBookmark.Add(strText)
         End Sub
     End Class
 
@@ -96,8 +95,6 @@ Namespace DataDynamics.ActiveReports
     ''' <summary>The pages of a run report.</summary>
     Public Class Document
         Public Pages As New List(Of Page)
-        ''' <summary>Bookmark text and its page number (1-based).</summary>
-        Public Bookmarks As New List(Of KeyValuePair(Of String, Integer))
         Public PageWidth As Single = 11.69F, PageHeight As Single = 8.27F
 
         Public Function PageImage(ByVal intPage As Integer, ByVal intDpi As Integer) As Bitmap
@@ -369,12 +366,6 @@ Namespace DataDynamics.ActiveReports
                 cp.Top += sngY
                 mpage.Controls.Add(cp)
             Next
-            If TypeOf sec Is Detail Then
-                For Each strMark As String In CType(sec, Detail).mlstBookmark
-                    Document.Bookmarks.Add(New KeyValuePair(Of String, Integer)(strMark, Document.Pages.Count))
-                Next
-                CType(sec, Detail).mlstBookmark.Clear()
-            End If
         End Sub
 
         Private Sub EndPage()

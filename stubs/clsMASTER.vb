@@ -81,41 +81,24 @@ Namespace clsMASTER
         ''' intFrom..intTo (blnItem) and for 99999 (blnAll), so bands without sales still print.
         ''' </summary>
         Public Function FncSNAME_DataTable_Get(ByVal dt As DataTable, ByVal blnItem As Boolean, ByVal blnAll As Boolean, ByVal intFrom As Integer, ByVal intTo As Integer) As Boolean
-            Dim lstTenpo As New List(Of Integer)
-            If blnItem Then
-                Using objCmd As New Npgsql.NpgsqlCommand("SELECT tenpo FROM tenpo WHERE kaisya = @kaisya AND tenpo BETWEEN @from AND @to ORDER BY tenpo", mcnnMate)
-                    objCmd.Parameters.AddWithValue("kaisya", mintKaisya)
-                    objCmd.Parameters.AddWithValue("from", intFrom)
-                    objCmd.Parameters.AddWithValue("to", intTo)
-                    Using objReader As Npgsql.NpgsqlDataReader = objCmd.ExecuteReader()
-                        While objReader.Read()
-                            lstTenpo.Add(objReader.GetInt32(0))
-                        End While
-                    End Using
-                End Using
-            End If
-            If blnAll Then lstTenpo.Add(99999)
-
-            Dim lstZone As New List(Of Long)
-            Using objCmd As New Npgsql.NpgsqlCommand("SELECT sub FROM sname WHERE kaisya = @kaisya AND main = 5 ORDER BY sub", mcnnMate)
+            Using objCmd As New Npgsql.NpgsqlCommand("SELECT t.tenpo, s.sub FROM (SELECT tenpo FROM tenpo WHERE @item AND kaisya = @kaisya AND tenpo BETWEEN @from AND @to" &
+                    " UNION ALL SELECT 99999 WHERE @all) t CROSS JOIN sname s WHERE s.kaisya = @kaisya AND s.main = 5 ORDER BY 1, 2", mcnnMate)
+                objCmd.Parameters.AddWithValue("item", blnItem)
+                objCmd.Parameters.AddWithValue("all", blnAll)
                 objCmd.Parameters.AddWithValue("kaisya", mintKaisya)
+                objCmd.Parameters.AddWithValue("from", intFrom)
+                objCmd.Parameters.AddWithValue("to", intTo)
                 Using objReader As Npgsql.NpgsqlDataReader = objCmd.ExecuteReader()
                     While objReader.Read()
-                        lstZone.Add(objReader.GetInt64(0))
+                        If dt.Rows.Find(New Object() {objReader.GetInt32(0), objReader.GetInt64(1)}) Is Nothing Then
+                            Dim objRow As DataRow = dt.NewRow
+                            objRow.Item("TENPO") = objReader.GetInt32(0)
+                            objRow.Item("TZONE") = objReader.GetInt64(1)
+                            dt.Rows.Add(objRow)
+                        End If
                     End While
                 End Using
             End Using
-
-            For Each intTenpo As Integer In lstTenpo
-                For Each lngZone As Long In lstZone
-                    If dt.Rows.Find(New Object() {intTenpo, lngZone}) Is Nothing Then
-                        Dim objRow As DataRow = dt.NewRow
-                        objRow.Item("TENPO") = intTenpo
-                        objRow.Item("TZONE") = lngZone
-                        dt.Rows.Add(objRow)
-                    End If
-                Next
-            Next
             Return True
         End Function
     End Class

@@ -35,12 +35,11 @@ Public Class RangeFormTests
                    dlg.Controls.OfType(Of TextBox).First.Text = "123"
                    dlg.AcceptButton.PerformClick()
                End Sub)
-        ' Posted, so that the timer answers the operator prompt while it is open.
-        Run(Sub(frm) frm.BeginInvoke(Sub()
-                                          PressKey(frm, 13)
-                                          strHeader = frm.CntHP.mcntHP_NAME(8)
-                                          PressKey(frm, 1)
-                                      End Sub))
+        Run(Sub(frm)
+                PressKey(frm, 13)
+                strHeader = frm.CntHP.mcntHP_NAME(8)
+                PressKey(frm, 1)
+            End Sub)
         Assert.Equal("00123", strHeader)
         Assert.Equal("00123", ReadIni("Xml担当者"))
         SetIni("Xml担当者", "00001")
