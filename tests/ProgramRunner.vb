@@ -105,7 +105,6 @@ Public Module ProgramRunner
         Dim t As Type = Reflection.Assembly.GetExecutingAssembly.GetTypes.First(Function(x) x.Name = strName(0))
         Try
             t.GetMethod(strName(1)).Invoke(Activator.CreateInstance(t), Nothing)
-            GC.Collect() : GC.WaitForPendingFinalizers()  ' forms left to the finalizer go while GDI+ is up
             Return 0
         Catch ex As Exception
             Console.Error.WriteLine(If(ex.InnerException, ex).ToString)
@@ -156,6 +155,8 @@ Public Module ProgramRunner
         gdtbTenpoTotal = New DataTable : gdtbKyaku = New DataTable
         ModMT2116_Main.Main()
         tmr.Dispose()
+        ' Mono leaves message boxes undisposed; their finalizer would reach the owner form after it is gone.
+        For Each frm As Form In mSeen : frm.Dispose() : Next
         If objError IsNot Nothing Then Throw New Exception("the run failed", objError)
     End Sub
 
