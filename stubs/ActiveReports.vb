@@ -123,21 +123,23 @@ Namespace DataDynamics.ActiveReports
             Return bmp
         End Function
 
-        ''' <summary>Prints the pages (A4 landscape) to the named printer, or the default one.</summary>
+        ''' <summary>Prints the pages (A4, a landscape page turned) to the named printer, or the default one.</summary>
         Public Sub Print(ByVal strPrinterName As String)
             Dim intPage As Integer = 0
             Using pd As New Printing.PrintDocument
                 If strPrinterName <> "" Then pd.PrinterSettings.PrinterName = strPrinterName
                 pd.PrintController = New Printing.StandardPrintController
                 pd.DocumentName = "MT2116"
-                pd.DefaultPageSettings.Landscape = True
                 For Each ps As Printing.PaperSize In pd.PrinterSettings.PaperSizes
                     If ps.Kind = Printing.PaperKind.A4 Then pd.DefaultPageSettings.PaperSize = ps
                 Next
+                ' Mono's CUPS printing turns only the first page of a landscape job, so the pages stay
+                ' portrait and a landscape page image is turned here.
                 AddHandler pd.PrintPage,
                     Sub(sender, e)
                         Using bmp As Bitmap = PageImage(intPage, 150)
-                            e.Graphics.DrawImage(bmp, New Rectangle(0, 0, CInt(PageWidth * 100), CInt(PageHeight * 100)))
+                            If bmp.Width > bmp.Height Then bmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                            e.Graphics.DrawImage(bmp, e.PageBounds)
                         End Using
                         intPage += 1
                         e.HasMorePages = intPage < Pages.Count
