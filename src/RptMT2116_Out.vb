@@ -821,7 +821,7 @@ Public Class RptMT2116_Out
                             End If
                             dtbTitle.Rows.Add(dtbRow)
                         End If
-                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ += 1
                             dtbRow = dtbTitle.NewRow
                             dtbRow.Item("POSY") = .gudt項目Data(i).mintPosY

@@ -1476,6 +1476,7 @@ Public Class mFrmMT2116
 
                     objForm100 = New FrmMT2116_設定
                     objForm100.ShowDialog()
+                    objForm100.Dispose()
                     objForm100 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
@@ -1499,6 +1500,7 @@ Public Class mFrmMT2116
                             ' 2 print at once, 3 PDF.
                             gintPrintType = 1
                             objForm.ShowDialog()
+                            objForm.Dispose()
                             objForm = Nothing
 
                         End If
@@ -1520,6 +1522,7 @@ Public Class mFrmMT2116
                             gFrmプリント範囲.CntFP.Refresh()
                             gintPrintType = 2
                             objForm.ShowDialog()
+                            objForm.Dispose()
                             objForm = Nothing
 
                             With gobjCommDB
@@ -1552,6 +1555,7 @@ Public Class mFrmMT2116
                             If intresult = 0 Then
                                 gintPrintType = 3
                                 objForm.ShowDialog()
+                                objForm.Dispose()
                                 objForm = Nothing
                             End If
                         Else

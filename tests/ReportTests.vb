@@ -20,17 +20,27 @@ Public Class ReportTests
     <Fact>
     Public Sub F5ShowsAPagePerStoreWithSharesAndTotals()
         If Not InProgram(Me, "") Then Return
-        Dim doc As Document = Nothing
+        Dim doc As Document = Nothing, frmReport As Form = Nothing, doc11 As Document = Nothing
         Run(Sub(frm)
                 Sales(frm)
                 Answer(Sub(f)
                            doc = f.Controls.OfType(Of Viewer).First.Document
+                           frmReport = f
                            f.Close()
                        End Sub)
                 PressKey(frm, 5)
                 Assert.True(frm.Visible)
+                Assert.True(frmReport.IsDisposed)
+                ' Pressed again with the store item as free selection (flag 11).
+                frm.gudt項目Data(1).mintFlag = 11
+                Answer(Sub(f)
+                           doc11 = f.Controls.OfType(Of Viewer).First.Document
+                           f.Close()
+                       End Sub)
+                PressKey(frm, 5)
                 frm.Close()
             End Sub)
+        Assert.Contains("自由選択", Enumerable.Range(1, 10).SelectMany(Function(n) Texts(doc11.Pages(0), "lbl" & n & "From")))
         Assert.Equal(3, doc.Pages.Count)
         Dim pg As Page = doc.Pages(0)
         Assert.Equal("時間帯別曜日売上一覧表（期間）", Texts(pg, "txtHead")(0))
