@@ -2,7 +2,7 @@
 Public Class FrmMT2116_設定
     Inherits Form
 
-    Private mstrFile As String = Application.StartupPath & "\INI\MT2116_時間帯曜日売上一覧表.xml"
+    Private mstrFile As String = gstrAPL_PATH & gFrmプリント範囲.mstr画面定義_File
     Private Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
     Private serializer As New System.Xml.Serialization.XmlSerializer(GetType(mFrmMT2116.XmlData))
     Private mFields() As System.Reflection.FieldInfo = GetType(mFrmMT2116.XmlData).GetFields

@@ -66,7 +66,6 @@ Public Module ModMT2116_Main
     Public gint締日 As Integer
 
     Public gstrPGMID As String = "MT2116"
-    Public gstrName As String
     Public gHeaderTitle As String
     Public gstrPrinterNm As String
     Public gcolB表示 As Color = Color.LightSkyBlue

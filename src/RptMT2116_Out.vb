@@ -384,12 +384,8 @@ Public Class RptMT2116_Out
     ''' This runs once per detail row. It copies row mintI of gdtbMain into the report fields and
     ''' looks up the store name, the time band name and the shares.
     ''' </summary>
-    Private Sub RptMT2116_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim mintColsCnt As Integer = gdtbMain.Columns.Count
-        Dim i As Integer
+    Private Sub RptMT2116_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         Dim mFindValue(1) As Object
-
-        i = 0
 
 
         ' mintI is the next row to read, and the report stops once it passes the last index. An
@@ -488,8 +484,7 @@ Public Class RptMT2116_Out
         ' labels as they stand when this line is formatted.
         Me.Detail.AddBookmark("(店舗：" & lblH_TENPO_CD.Text & ")" & lblH_TENPO_NM.Text & "\(時間帯：" & txtTZONE.Text & ")")
         ' Shading alternates by detail line: even counts get WhiteSmoke and odd counts get White.
-        ' The counter is the class field i. FetchData declares its own local i, which does not
-        ' touch this one.
+        ' The counter is the class field i.
         If i Mod 2 = 0 Then
             Me.Detail.BackColor = Color.WhiteSmoke
         Else

@@ -753,7 +753,6 @@ Public Class mFrmMT2116
 
     Private Sub subＣＳＶ書出処理()
 
-        Dim strFileName As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -784,7 +783,6 @@ Public Class mFrmMT2116
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
 
@@ -987,12 +985,10 @@ Public Class mFrmMT2116
     End Function
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim intColumns_CNT As Integer
         Dim dtParent As DataRow
         Dim decARARI(7) As Decimal
         Dim intRec As Integer = 0
 
-        intColumns_CNT = gdtbMain.Columns.Count
         Dim objParentKEY(1) As Object
         Dim objParentKEY_1(0) As Object
 
@@ -1840,7 +1836,6 @@ Public Class mFrmMT2116
     Private Function subPDFFile_Out() As Integer
 
 
-        Dim strFileName As String
         Dim intStatus As Integer
 
         ' The PDF export uses the same file-dialog fields as the CSV export, with a PDF name and
@@ -1855,7 +1850,6 @@ Public Class mFrmMT2116
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
 
@@ -2026,8 +2020,7 @@ Public Class mFrmMT2116
             gdtbMain.Clear()
 
             ' The sorted copy replaces the shared gdtbMain reference. Any code that still holds
-            ' the old table sees only the rows cleared at 1932, so read gdtbMain again after this
-            ' call.
+            ' the old table sees only its cleared rows, so read gdtbMain again after this call.
             gdtbMain = dtbSORT
 
             .CntFP.mcntFPintPbar(1) = 3

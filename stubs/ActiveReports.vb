@@ -248,7 +248,7 @@ Namespace DataDynamics.ActiveReports
                 xml.Load(st)
             End Using
             Dim root As Xml.XmlElement = xml.DocumentElement
-            Document.PageWidth = Num(root, "PageWidth", 11.69F) : Document.PageHeight = Num(root, "PageHeight", 8.27F)
+            Document.PageWidth = Num(root, "PageWidth", Document.PageWidth) : Document.PageHeight = Num(root, "PageHeight", Document.PageHeight)
             msngLeft = Num(root, "Left", 0) : msngTop = Num(root, "Top", 0)
             msngRight = Num(root, "Right", 0) : msngBottom = Num(root, "Bottom", 0)
             For Each xs As Xml.XmlElement In root.SelectNodes("Section")
